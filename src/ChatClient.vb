@@ -12,7 +12,7 @@ Public Class ChatClient
 
 #Region "--SQL連線宣告--"
     '登入人IP
-    Dim 登入人IP As String = "203.0.113.10,4567"
+    Dim 登入人IP As String = If(Environment.GetEnvironmentVariable("MSN_SQL_SERVER"), "203.0.113.10,4567")
 
     Friend Sub SQL_連線字串_正式()
         ' Connection Timeout=0 makes Open wait without limit, and Max pool size caps pooled
