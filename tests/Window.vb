@@ -22,6 +22,14 @@ Module Window
         End Try
     End Sub
 
+    ''' <summary>Runs one statement on the SQL Server stand-in and returns its first value.</summary>
+    Function Sql(text As String) As Object
+        Using conn As New SqlClient.SqlConnection("Data Source=" & Environment.GetEnvironmentVariable("MSN_SQL_SERVER") & ";Initial Catalog=MIVETRO-VALMELOR-MSN;User ID=test;Password=test")
+            conn.Open()
+            Return New SqlClient.SqlCommand(text, conn).ExecuteScalar()
+        End Using
+    End Function
+
     ''' <summary>Pumps the message loop until done() holds or ms pass; returns done().</summary>
     Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
         Dim limit = Date.Now.AddMilliseconds(ms)
