@@ -1,13 +1,18 @@
 #!/bin/bash
 # Builds everything and runs all tests under Xvfb, against the SQL Server stand-in on
-# 127.0.0.1:14330 with a new database.
+# 127.0.0.1:14330 with a new database and the chat server stand-in on 127.0.0.1:11000.
 set -e
 cd "$(dirname "$0")"
 dotnet build ChatClient.slnx
+for out in src/bin/Debug/net48 tests/bin/Debug/net48; do
+    gcc -shared -fPIC -o $out/libuser32.so stubs/user32/user32.c
+done
 db=$(mktemp -u /tmp/msn-test-XXXXXX.db)
 mono stubs/SqlServer/bin/Debug/net48/SqlServer.exe 14330 "$db" &
 sql=$!
-trap 'kill $sql; rm -f "$db"' EXIT
-until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null; do sleep 0.2; done
+mono stubs/ChatServer/bin/Debug/net48/ChatServer.exe &
+chat=$!
+trap 'kill $sql $chat; rm -f "$db"' EXIT
+until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && (exec 3<>/dev/tcp/127.0.0.1/11000) 2>/dev/null; do sleep 0.2; done
 export MONO_IOMAP=all MSN_SQL_SERVER=127.0.0.1,14330
-xvfb-run -a dotnet test ChatClient.slnx --no-build
+xvfb-run -a -n $((RANDOM % 900 + 100)) dotnet test ChatClient.slnx --no-build

@@ -299,11 +299,11 @@ Public Class ChatClient
                 cliSocket.Send(Encoding.UTF8.GetBytes("Heart" & "|" & "0"))
                 reConnect += 1
                 If 系統語言_cb.Text = "繁體中文" Then
-                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"網路中斷，正在嘗試重新連線!!重連次數：" + reConnect.ToString()})
+                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"網路中斷，正在嘗試重新連線!!重連次數：" + reConnect.ToString(), EventArgs.Empty})
                 ElseIf 系統語言_cb.Text = "English" Then
-                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"The network is disconnected, trying to reconnect!! Number of reconnections：" + reConnect.ToString()})
+                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"The network is disconnected, trying to reconnect!! Number of reconnections：" + reConnect.ToString(), EventArgs.Empty})
                 ElseIf 系統語言_cb.Text = "Indonesian" Then
-                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Jaringan terputus, mencoba menyambung kembali!! Jumlah koneksi ulang：" + reConnect.ToString()})
+                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Jaringan terputus, mencoba menyambung kembali!! Jumlah koneksi ulang：" + reConnect.ToString(), EventArgs.Empty})
                 End If
             End If
 
@@ -311,11 +311,11 @@ Public Class ChatClient
             ' further heartbeats.
             If reConnect = 5 Then
                 If 系統語言_cb.Text = "繁體中文" Then
-                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"重連失敗，請通知系統管理員!!"})
+                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"重連失敗，請通知系統管理員!!", EventArgs.Empty})
                 ElseIf 系統語言_cb.Text = "English" Then
-                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Reconnection failed, please notify the system administrator!!"})
+                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Reconnection failed, please notify the system administrator!!", EventArgs.Empty})
                 ElseIf 系統語言_cb.Text = "Indonesian" Then
-                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Sambungan ulang gagal, harap beri tahu administrator sistem!!"})
+                    Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Sambungan ulang gagal, harap beri tahu administrator sistem!!", EventArgs.Empty})
                 End If
                 cliSocket.Close()
                 Timer10.Enabled = False
@@ -403,7 +403,7 @@ Public Class ChatClient
                 Select Case rAry(0)
                     Case "Chat"
                         serverIsRun = True
-                        Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {rAry(1)})
+                        Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {rAry(1), EventArgs.Empty})
 
                     Case "Heart"
                         serverIsRun = True
