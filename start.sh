@@ -12,4 +12,4 @@ up 4567 || nohup mono stubs/SqlServer/bin/Debug/net48/SqlServer.exe 4567 "$PWD/M
 up 11000 || nohup mono stubs/ChatServer/bin/Debug/net48/ChatServer.exe > chatserver.log 2>&1 &
 until up 4567 && up 11000; do sleep 0.2; done
 export MONO_IOMAP=all MSN_SQL_SERVER=127.0.0.1,4567
-mono stubs/ERP/bin/Debug/net48/MIVETRO-VALMELOR-ERP-SYS.exe "$1" $out/ChatClient.exe
+stubs/ERP/bin/Debug/net48/MIVETRO-VALMELOR-ERP-SYS "$1" $out/ChatClient.exe
