@@ -1,6 +1,6 @@
 #!/bin/bash
-# Builds everything and runs all tests under Xvfb, against the SQL Server stand-in on
-# 127.0.0.1:14330 with a new database and the chat server stand-in on 127.0.0.1:11000.
+# Builds everything and runs all tests on a display of their own (Xvfb), against the SQL Server
+# stand-in on 127.0.0.1:14330 with a new database and the chat server stand-in on 127.0.0.1:11000.
 set -e
 cd "$(dirname "$0")"
 dotnet build ChatClient.slnx
@@ -12,7 +12,10 @@ mono stubs/SqlServer/bin/Debug/net48/SqlServer.exe 14330 "$db" &
 sql=$!
 mono stubs/ChatServer/bin/Debug/net48/ChatServer.exe &
 chat=$!
-trap 'kill $sql $chat; rm -f "$db"' EXIT
+exec 5< <(exec Xvfb -displayfd 1 -screen 0 1280x1024x24 -nolisten tcp 2>/dev/null)
+xvfb=$!
+trap 'kill $sql $chat $xvfb; rm -f "$db"' EXIT
+read -r display <&5
 until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && (exec 3<>/dev/tcp/127.0.0.1/11000) 2>/dev/null; do sleep 0.2; done
-export MONO_IOMAP=all MSN_SQL_SERVER=127.0.0.1,14330
-xvfb-run -a -n $((RANDOM % 900 + 100)) dotnet test ChatClient.slnx --no-build
+export MONO_IOMAP=all MSN_SQL_SERVER=127.0.0.1,14330 DISPLAY=:$display
+dotnet test ChatClient.slnx --no-build
