@@ -1,6 +1,7 @@
 #!/bin/bash
-# Builds everything and runs all tests on a display of their own (Xvfb), against the SQL Server
-# stand-in on 127.0.0.1:14330 with a new database and the chat server stand-in on 127.0.0.1:11000.
+# Builds everything and runs all tests on a display of their own (Xvfb, with the openbox window
+# manager, which minimises and raises windows), against the SQL Server stand-in on
+# 127.0.0.1:14330 with a new database and the chat server stand-in on 127.0.0.1:11000.
 set -e
 cd "$(dirname "$0")"
 dotnet build ChatClient.slnx
@@ -14,8 +15,10 @@ mono stubs/ChatServer/bin/Debug/net48/ChatServer.exe &
 chat=$!
 exec 5< <(exec Xvfb -displayfd 1 -screen 0 1280x1024x24 -nolisten tcp 2>/dev/null)
 xvfb=$!
-trap 'kill $sql $chat $xvfb; rm -f "$db"' EXIT
+trap 'kill $sql $chat $wm $xvfb; rm -f "$db"' EXIT
 read -r display <&5
+DISPLAY=:$display openbox > /dev/null 2>&1 &
+wm=$!
 until (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && (exec 3<>/dev/tcp/127.0.0.1/11000) 2>/dev/null; do sleep 0.2; done
 export MONO_IOMAP=all MSN_SQL_SERVER=127.0.0.1,14330 DISPLAY=:$display
-dotnet test ChatClient.slnx --no-build
+dotnet test ChatClient.slnx --no-build --logger "console;verbosity=normal"

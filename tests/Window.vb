@@ -30,7 +30,7 @@ Module Window
         Try
             body(form)
         Finally
-            If Not form.IsDisposed Then form.Close()
+            If Not form.IsDisposed Then MessageOf(AddressOf form.Close)
             Application.DoEvents()
         End Try
     End Sub
