@@ -15,9 +15,9 @@ Public Class ChatClient
     Dim 登入人IP As String = If(Environment.GetEnvironmentVariable("MSN_SQL_SERVER"), "203.0.113.10,4567")
 
     Friend Sub SQL_連線字串_正式()
-        ' Connection Timeout=0 makes Open wait without limit, and Max pool size caps pooled
+        ' Connection Timeout=15 makes Open give up after 15 s, and Max pool size caps pooled
         ' connections at 200.
-        ConString = "Data Source=" + 登入人IP + ";Initial Catalog=MIVETRO-VALMELOR-MSN;Persist Security Info=True;User ID=<user>;Password=<password>;Max pool size = 200;Connection Timeout=0"
+        ConString = "Data Source=" + 登入人IP + ";Initial Catalog=MIVETRO-VALMELOR-MSN;Persist Security Info=True;User ID=<user>;Password=<password>;Max pool size = 200;Connection Timeout=15"
     End Sub
     Public ConString As String
     Public gUserName As String
@@ -274,6 +274,7 @@ Public Class ChatClient
     Dim Timer10 As New System.Timers.Timer(heartTime)
     ' 設置定時器
     Private Sub SetTimer1()
+        RemoveHandler Timer10.Elapsed, AddressOf HeartBeat
         AddHandler Timer10.Elapsed, AddressOf HeartBeat
         Timer10.AutoReset = True
         Timer10.Enabled = True
@@ -296,7 +297,6 @@ Public Class ChatClient
                 reConnect = 0
                 Return
             ElseIf serverIsRun = False And reConnect <> 5 Then
-                cliSocket.Send(Encoding.UTF8.GetBytes("Heart" & "|" & "0"))
                 reConnect += 1
                 If 系統語言_cb.Text = "繁體中文" Then
                     Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"網路中斷，正在嘗試重新連線!!重連次數：" + reConnect.ToString(), EventArgs.Empty})
@@ -305,10 +305,13 @@ Public Class ChatClient
                 ElseIf 系統語言_cb.Text = "Indonesian" Then
                     Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Jaringan terputus, mencoba menyambung kembali!! Jumlah koneksi ulang：" + reConnect.ToString(), EventArgs.Empty})
                 End If
+                ' Sent after the miss is counted and shown, so a dead link that makes Send throw
+                ' still counts.
+                cliSocket.Send(Encoding.UTF8.GetBytes("Heart" & "|" & "0"))
             End If
 
-            ' This is reached in the same tick as the fifth miss, and stopping Timer10 ends
-            ' further heartbeats.
+            ' This is reached in the same tick as the fifth miss (in the next one when that
+            ' heartbeat's Send threw), and stopping Timer10 ends further heartbeats.
             If reConnect = 5 Then
                 If 系統語言_cb.Text = "繁體中文" Then
                     Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"重連失敗，請通知系統管理員!!", EventArgs.Empty})
@@ -337,15 +340,16 @@ Public Class ChatClient
         Dim ipAddressValue As String = Me.ipAddressText.Text
         Dim portText As String = Me.portText.Text
 
-        ' IPAddress.Parse accepts only a literal address, and bad text throws here, outside the
-        ' Try.
-        Dim point As New IPEndPoint(IPAddress.Parse(ipAddressValue), Integer.Parse(portText))
-
-        cliSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-
-        ' The handshake "0" goes out as UTF-16 (Encoding.Unicode, 2 bytes), while every later
-        ' frame is UTF-8, so the server has to read this first packet differently.
         Try
+            ' IPAddress.Parse accepts only a literal address, and bad text throws here, into the
+            ' Catch.
+            Dim point As New IPEndPoint(IPAddress.Parse(ipAddressValue), Integer.Parse(portText))
+
+            If cliSocket IsNot Nothing Then cliSocket.Close()
+            cliSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+
+            ' The handshake "0" goes out as UTF-16 (Encoding.Unicode, 2 bytes), while every later
+            ' frame is UTF-8, so the server has to read this first packet differently.
             ' 連接
             cliSocket.Connect(point)
             ' 發送0代表，這個用戶需要接受
@@ -387,12 +391,13 @@ Public Class ChatClient
         Dim reciveData(1024) As Byte
         Dim recvData As String = String.Empty
 
-        ' The loop ends only through the Catch, when a closed socket or Abort raises inside
-        ' Receive.
+        ' The loop ends when the server closes the connection (Receive returns 0), or through
+        ' the Catch, when a closed socket or Abort raises inside Receive.
         While (True)
             Try
                 ' 存儲接受的字節數
                 Dim Bytes As Integer = cliSocket.Receive(reciveData)
+                If Bytes = 0 Then Return
                 ' 存儲接受的數據
                 recvData = Encoding.UTF8.GetString(reciveData, 0, Bytes)
                 ' 添加到界面
@@ -645,9 +650,9 @@ Public Class ChatClient
         複製用_tb.Text = ListBox1.SelectedItem
         Dim ALLreportAry() As String
         ' Chat lines look like "name : text", so index 2 is the first word of the text; for
-        ' example, "user : hello there" gives "hello". One-word lines are copied whole.
+        ' example, "user : hello there" gives "hello". Lines of one or two words are copied whole.
         ALLreportAry = 複製用_tb.Text.Trim().Split(" ")
-        If ALLreportAry.Length = 1 Then
+        If ALLreportAry.Length < 3 Then
             複製用_tb.Text = ListBox1.SelectedItem
         Else
             複製用_tb.Text = ALLreportAry(2)

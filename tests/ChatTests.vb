@@ -25,10 +25,25 @@ Public Class ChatTests
     Public Sub ConnectButtonConnectsAndSaysSo()
         Run("連線測試", "127.0.0.2",
             Sub(form)
+                form.ipAddressText.Text = "chat-host"
+                Assert.NotEqual("", MessageOf(AddressOf form.ConnectServerButton.PerformClick))
+                Assert.Empty(form.ListBox1.Items)
                 Using server = OwnServer(form)
                     Assert.True(Hears(server, Encoding.UTF8.GetString(Encoding.Unicode.GetBytes("0"))))
                     Assert.Equal("Successfully Connected!!", Lines(form))
                     Assert.Equal("Successfully Connected!!", form.RichTextBox1.Text)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ServerClosingEndsTheReceiveLoop()
+        Run("伺服器關閉測試", "127.0.0.2",
+            Sub(form)
+                Using server = OwnServer(form)
+                    Dim receiver = CType(GetType(ChatClient.ChatClient).GetField("myThread", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), Threading.Thread)
+                    server.Shutdown(SocketShutdown.Both)
+                    Assert.True(WaitFor(Function() Not receiver.IsAlive))
                 End Using
             End Sub)
     End Sub

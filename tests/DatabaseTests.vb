@@ -51,6 +51,31 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub SilentDatabaseServerFailsTheOpenInsteadOfHanging()
+        Dim silent As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        silent.Start()
+        Dim configured = Environment.GetEnvironmentVariable("MSN_SQL_SERVER")
+        Environment.SetEnvironmentVariable("MSN_SQL_SERVER", "127.0.0.1," & CType(silent.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim form As New ChatClient.ChatClient()
+        Environment.SetEnvironmentVariable("MSN_SQL_SERVER", configured)
+        Dim failure As Exception = Nothing
+        Dim opener As New Threading.Thread(
+            Sub()
+                form.SQL_連線字串_正式()
+                Try
+                    form.ConnOpen()
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub) With {.IsBackground = True}
+        opener.Start()
+        Assert.True(opener.Join(60000))
+        Assert.IsType(Of SqlClient.SqlException)(failure)
+        silent.Stop()
+        form.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub CloseLogsTheUserOutAndDeletesTheStartFiles()
         Run("關閉測試", "127.0.0.2", Sub(form) form.Close())
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM 登入者 WHERE [USER] = '關閉測試'")))

@@ -22,6 +22,8 @@ Public Class ViewTests
                 Using server = OwnServer(form)
                     server.Send(Encoding.UTF8.GetBytes("Chat|user : hello there"))
                     Assert.True(WaitFor(Function() form.ListBox1.Items.Count = 2))
+                    form.ListBox1.SelectedIndex = 0
+                    Assert.Equal("Successfully Connected!!", form.複製用_tb.Text)
                     form.ListBox1.SelectedIndex = 1
                     Assert.Equal("hello", form.複製用_tb.Text)
                     form.Copy_tsm.PerformClick()
