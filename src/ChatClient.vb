@@ -272,10 +272,12 @@ Public Class ChatClient
     Dim heartTime As Integer = 3000000
     ' 定時器
     Dim Timer10 As New System.Timers.Timer(heartTime)
+    ' One delegate, so that RemoveHandler finds the one that AddHandler attached
+    Dim HeartBeatHandler As System.Timers.ElapsedEventHandler = AddressOf HeartBeat
     ' 設置定時器
     Private Sub SetTimer1()
-        RemoveHandler Timer10.Elapsed, AddressOf HeartBeat
-        AddHandler Timer10.Elapsed, AddressOf HeartBeat
+        RemoveHandler Timer10.Elapsed, HeartBeatHandler
+        AddHandler Timer10.Elapsed, HeartBeatHandler
         Timer10.AutoReset = True
         Timer10.Enabled = True
         Timer10.Start()
