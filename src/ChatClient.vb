@@ -97,15 +97,15 @@ Public Class ChatClient
         CmdSet_For_dr()
     End Sub
     Private Sub Set_使用者()
-        Dim dt As New DataSet
+        Dim ds As New DataSet
         清單_dgv.DataSource = Nothing
-        dt.Clear()
+        ds.Clear()
         清單_dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
         清單_dgv.ColumnHeadersHeight = 25
         清單_dgv.AllowUserToAddRows = False
         SQL_登入者()
-        da.Fill(dt)
-        清單_dgv.DataSource = dt.Tables(0)
+        da.Fill(ds)
+        清單_dgv.DataSource = ds.Tables(0)
         conn.Close()
     End Sub
     ''' <summary>
@@ -113,15 +113,15 @@ Public Class ChatClient
     ''' about 9%, 23% and 69% of the width.
     ''' </summary>
     Private Sub Set_歷史對話()
-        Dim dt As New DataSet
+        Dim ds As New DataSet
         歷史對話_dgv.DataSource = Nothing
-        dt.Clear()
+        ds.Clear()
         歷史對話_dgv.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
         歷史對話_dgv.ColumnHeadersHeight = 25
         歷史對話_dgv.AllowUserToAddRows = False
         SQL_歷史對話()
-        da.Fill(dt)
-        歷史對話_dgv.DataSource = dt.Tables(0)
+        da.Fill(ds)
+        歷史對話_dgv.DataSource = ds.Tables(0)
         conn.Close()
 
         歷史對話_dgv.Columns(0).FillWeight = 30
@@ -176,11 +176,11 @@ Public Class ChatClient
 
         If File.Exists(AppPath & "\LIVE.txt") Then
             Dim contents As String = My.Computer.FileSystem.ReadAllText(AppPath & "\LIVE.txt", System.Text.Encoding.GetEncoding(950))
-            Dim ALLreportAry() As String
+            Dim lines() As String
             ' The String vbCrLf binds to the Char overload as vbCr alone, so the text splits at CR
             ' and only the first line is used; code page 950 is Big5.
-            ALLreportAry = contents.Trim().Split(vbCrLf)
-            ipAddressText.Text = ALLreportAry(0)
+            lines = contents.Trim().Split(vbCrLf)
+            ipAddressText.Text = lines(0)
         Else
             MsgBox("NO SET SERVER LIVE!!")
             ipAddressText.Text = "127.0.0.1"
@@ -188,9 +188,9 @@ Public Class ChatClient
 
         If File.Exists(AppPath & "\USER.txt") Then
             Dim contents As String = My.Computer.FileSystem.ReadAllText(AppPath & "\USER.txt", System.Text.Encoding.GetEncoding(950))
-            Dim ALLreportAry() As String
-            ALLreportAry = contents.Trim().Split(vbCrLf)
-            gUserName = ALLreportAry(0)
+            Dim lines() As String
+            lines = contents.Trim().Split(vbCrLf)
+            gUserName = lines(0)
         Else
             MsgBox("NO SET USER!!")
             gUserName = "USER"
@@ -223,7 +223,7 @@ Public Class ChatClient
     ''' </summary>
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
 
-        Dim SSS As Boolean = True
+        Dim hostMissing As Boolean = True
 
         Dim ps() As System.Diagnostics.Process
         ps = System.Diagnostics.Process.GetProcesses()
@@ -231,11 +231,11 @@ Public Class ChatClient
         For Each p As System.Diagnostics.Process In ps
             ' ProcessName carries no ".exe", and Equals is case-sensitive.
             If "MIVETRO-VALMELOR-ERP-SYS".Equals(p.ProcessName) Then
-                SSS = False
+                hostMissing = False
             End If
         Next
 
-        If SSS = True Then
+        If hostMissing = True Then
             Timer2.Enabled = False
             DisconnectButton.PerformClick()
             Close()
@@ -271,16 +271,16 @@ Public Class ChatClient
     ' 輸出時間間隔
     Dim heartTime As Integer = 3000000
     ' 定時器
-    Dim Timer10 As New System.Timers.Timer(heartTime)
+    Dim HeartBeatTimer As New System.Timers.Timer(heartTime)
     ' One delegate, so that RemoveHandler finds the one that AddHandler attached
     Dim HeartBeatHandler As System.Timers.ElapsedEventHandler = AddressOf HeartBeat
     ' 設置定時器
-    Private Sub SetTimer1()
-        RemoveHandler Timer10.Elapsed, HeartBeatHandler
-        AddHandler Timer10.Elapsed, HeartBeatHandler
-        Timer10.AutoReset = True
-        Timer10.Enabled = True
-        Timer10.Start()
+    Private Sub SetHeartBeatTimer()
+        RemoveHandler HeartBeatTimer.Elapsed, HeartBeatHandler
+        AddHandler HeartBeatTimer.Elapsed, HeartBeatHandler
+        HeartBeatTimer.AutoReset = True
+        HeartBeatTimer.Enabled = True
+        HeartBeatTimer.Start()
     End Sub
 
     Private serverIsRun As Boolean = False
@@ -313,7 +313,7 @@ Public Class ChatClient
             End If
 
             ' This is reached in the same tick as the fifth miss (in the next one when that
-            ' heartbeat's Send threw), and stopping Timer10 ends further heartbeats.
+            ' heartbeat's Send threw), and stopping HeartBeatTimer ends further heartbeats.
             If reConnect = 5 Then
                 If 系統語言_cb.Text = "繁體中文" Then
                     Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"重連失敗，請通知系統管理員!!", EventArgs.Empty})
@@ -323,7 +323,7 @@ Public Class ChatClient
                     Me.BeginInvoke(New EventHandler(AddressOf AddInfo), New Object() {"Sambungan ulang gagal, harap beri tahu administrator sistem!!", EventArgs.Empty})
                 End If
                 cliSocket.Close()
-                Timer10.Enabled = False
+                HeartBeatTimer.Enabled = False
                 myThread.Abort()
             End If
 
@@ -379,7 +379,7 @@ Public Class ChatClient
             myThread.Start()
 
             ' 設置定時器發送心跳
-            SetTimer1()
+            SetHeartBeatTimer()
 
         Catch ee As Exception
             MessageBox.Show(ee.Message)
@@ -551,8 +551,8 @@ Public Class ChatClient
                 End If
 
             End If
-            Timer10.Close()
-            Timer10.Dispose()
+            HeartBeatTimer.Close()
+            HeartBeatTimer.Dispose()
             myThread.Abort()
 
             ' Closing the socket makes a pending Receive fail, which also ends ReciveMsg.
@@ -609,7 +609,7 @@ Public Class ChatClient
                 End If
 
             End If
-            Timer10.Close()
+            HeartBeatTimer.Close()
             myThread.Abort()
 
             If cliSocket IsNot Nothing Then
@@ -650,14 +650,14 @@ Public Class ChatClient
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
 
         複製用_tb.Text = ListBox1.SelectedItem
-        Dim ALLreportAry() As String
+        Dim words() As String
         ' Chat lines look like "name : text", so index 2 is the first word of the text; for
         ' example, "user : hello there" gives "hello". Lines of one or two words are copied whole.
-        ALLreportAry = 複製用_tb.Text.Trim().Split(" ")
-        If ALLreportAry.Length < 3 Then
+        words = 複製用_tb.Text.Trim().Split(" ")
+        If words.Length < 3 Then
             複製用_tb.Text = ListBox1.SelectedItem
         Else
-            複製用_tb.Text = ALLreportAry(2)
+            複製用_tb.Text = words(2)
         End If
 
     End Sub
