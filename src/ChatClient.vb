@@ -196,9 +196,7 @@ Public Class ChatClient
             gUserName = "USER"
         End If
 
-        Dim D_portText As Integer = 11000
-
-        portText.Text = CStr(D_portText)
+        portText.Text = "11000"
         USER_tb.Text = gUserName
 
         ' Auto-connect happens only for the two literal addresses; any other address from LIVE.txt
@@ -339,13 +337,10 @@ Public Class ChatClient
     ' 連接服務器
     Private Sub ConnectServerButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectServerButton.Click
 
-        Dim ipAddressValue As String = Me.ipAddressText.Text
-        Dim portText As String = Me.portText.Text
-
         Try
             ' IPAddress.Parse accepts only a literal address, and bad text throws here, into the
             ' Catch.
-            Dim point As New IPEndPoint(IPAddress.Parse(ipAddressValue), Integer.Parse(portText))
+            Dim point As New IPEndPoint(IPAddress.Parse(ipAddressText.Text), Integer.Parse(portText.Text))
 
             If cliSocket IsNot Nothing Then cliSocket.Close()
             cliSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
@@ -355,7 +350,7 @@ Public Class ChatClient
             ' 連接
             cliSocket.Connect(point)
             ' 發送0代表，這個用戶需要接受
-            cliSocket.Send(Encoding.Unicode.GetBytes(CStr(0)))
+            cliSocket.Send(Encoding.Unicode.GetBytes("0"))
             If 系統語言_cb.Text = "繁體中文" Then
                 ListBox1.Items.Add("連線成功!!")
                 RichTextBox1.AppendText("連線成功!!")
@@ -451,7 +446,7 @@ Public Class ChatClient
             Dim Data As Byte() = System.Text.Encoding.UTF8.GetBytes("Chat" + "|" + gUserName + " : " + 文字框_tb.Text)
 
             ' The local echo is added at once, without waiting for the server to relay it.
-            Dim Int As Integer = cliSocket.Send(Data)
+            cliSocket.Send(Data)
             ListBox1.Items.Add(gUserName + " : " + 文字框_tb.Text)
 
             RichTextBox1.AppendText(vbCr + gUserName + " : " + 文字框_tb.Text)
@@ -540,14 +535,11 @@ Public Class ChatClient
 
             If serverIsRun And cliSocket IsNot Nothing Then
                 If 系統語言_cb.Text = "繁體中文" Then
-                    Dim cttt As Byte() = System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "退出會議室！")
-                    Dim cIntA As Integer = cliSocket.Send(cttt)
+                    cliSocket.Send(System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "退出會議室！"))
                 ElseIf 系統語言_cb.Text = "English" Then
-                    Dim cttt As Byte() = System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Exit The Meeting Room！")
-                    Dim cIntA As Integer = cliSocket.Send(cttt)
+                    cliSocket.Send(System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Exit The Meeting Room！"))
                 ElseIf 系統語言_cb.Text = "Indonesian" Then
-                    Dim cttt As Byte() = System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Keluar Dari Ruang Rapat！")
-                    Dim cIntA As Integer = cliSocket.Send(cttt)
+                    cliSocket.Send(System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Keluar Dari Ruang Rapat！"))
                 End If
 
             End If
@@ -587,22 +579,19 @@ Public Class ChatClient
             If serverIsRun And cliSocket IsNot Nothing Then
                 If 系統語言_cb.Text = "繁體中文" Then
 
-                    Dim ctt As Byte() = System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "退出會議室!")
-                    Dim [cInt] As Integer = cliSocket.Send(ctt)
+                    cliSocket.Send(System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "退出會議室!"))
                     ListBox1.Items.Add("【本地信息 : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff") + "】:" + "   你已退出會議室！")
                     RichTextBox1.AppendText(vbCr + "【本地信息 : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff") + "】:" + "   你已退出會議室！")
 
                 ElseIf 系統語言_cb.Text = "English" Then
 
-                    Dim ctt As Byte() = System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Exit The Meeting Room!")
-                    Dim [cInt] As Integer = cliSocket.Send(ctt)
+                    cliSocket.Send(System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Exit The Meeting Room!"))
                     ListBox1.Items.Add("【Local Information : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff") + "】:" + "   You have left the meeting room！")
                     RichTextBox1.AppendText(vbCr + "【Local Information : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff") + "】:" + "   You have left the meeting room！")
 
                 ElseIf 系統語言_cb.Text = "Indonesian" Then
 
-                    Dim ctt As Byte() = System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Keluar Dari Ruang Rapat!")
-                    Dim [cInt] As Integer = cliSocket.Send(ctt)
+                    cliSocket.Send(System.Text.Encoding.UTF8.GetBytes("Exit" + "|" + "Keluar Dari Ruang Rapat!"))
                     ListBox1.Items.Add("【Informasi Lokal : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff") + "】:" + "   Anda telah meninggalkan ruang rapat！")
                     RichTextBox1.AppendText(vbCr + "【Informasi Lokal : " + DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff") + "】:" + "   Anda telah meninggalkan ruang rapat！")
 
@@ -637,12 +626,12 @@ Public Class ChatClient
     Private Sub 文字框_tb_KeyPress(sender As Object, e As KeyPressEventArgs) Handles 文字框_tb.KeyPress
 
         ' Swallowing Enter stops the single-line box from beeping before the send.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             e.Handled = True
         End If
 
 
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             SendInfoButton.PerformClick()
         End If
     End Sub
