@@ -41,7 +41,7 @@ Public Class ViewTests
                 form.WindowState = FormWindowState.Minimized
                 Assert.True(WaitFor(Function() form.WindowState = FormWindowState.Minimized))
                 GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.NotifyIcon1, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
-                Assert.True(WaitFor(Function() form.WindowState = FormWindowState.Normal AndAlso Form.ActiveForm Is form))
+                Assert.True(WaitFor(Function() form.WindowState = FormWindowState.Normal AndAlso System.Windows.Forms.Form.ActiveForm Is form))
             End Sub)
     End Sub
 End Class
